@@ -74,3 +74,10 @@ End Class
 Public Class RainUsers
     Public Property user As New RainUser
 End Class
+
+Public Class ChatUser
+End Class
+
+Public Class RainUser
+    Public Property name As String
+End Class

@@ -659,3 +659,10 @@ Public Class Bet
     End Property
 
 End Class
+
+''' <summary>
+''' One public chat room; DonationForm sends the tip through its id.
+''' </summary>
+Public Class RoomInfo
+    Public Property id As String
+End Class

@@ -35,3 +35,12 @@ End Class
 Public Class messageChats
     Public Property chatId As String
 End Class
+
+''' <summary>
+''' One graphql-ws message: the subscription id, the message type and its payload.
+''' </summary>
+Public Class messageData
+    Public Property id As String
+    Public Property type As String
+    Public Property payload As New messagePayload
+End Class
