@@ -318,6 +318,7 @@ Public Class Form1
                             My.Computer.Audio.Play(Application.StartupPath & "\ding.wav", AudioPlayMode.Background)
                         End If
 
+                        Call changeTextControl(Me.Button5, "Pause On Pattern")
                         Call enabledControl(Button1, True)
                         Call enabledControl(Button2, True)
                         Call enabledControl(Button3, True)

@@ -15,7 +15,7 @@ Public Class StakeRequest
     Public x_api_nonce As String
 
 
-    Public base_url As String = "https://api.stake.games/graphql"
+    Public base_url As String = My.Settings.base_url
     Public requestLists As New List(Of RequestData)
     ''' <summary>
     ''' Shared query text for the methods that do not embed their own document. It must hold the

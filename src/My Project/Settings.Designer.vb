@@ -58,6 +58,15 @@ Namespace My
                 Me("last_pattern") = Value
             End Set
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),
+         Global.System.Configuration.DefaultSettingValueAttribute("https://api.stake.games/graphql")>
+        Public ReadOnly Property base_url() As String
+            Get
+                Return CType(Me("base_url"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 

@@ -25,9 +25,11 @@ Public Class RandomTests
 
     <Fact>
     Public Sub RandomStringHasTwelveKeyCharactersPerKey()
-        Dim s As String = Functions.randomString(20)
-        Assert.Equal(240, s.Length)
-        Assert.Matches("^[A-Za-z0-9]+$", s)
-        Assert.NotEqual(s, Functions.randomString(20))
+        Ui.Run(Sub()
+                   Dim s As String = Functions.randomString(20)
+                   Assert.Equal(240, s.Length)
+                   Assert.Matches("^[A-Za-z0-9]+$", s)
+                   Assert.NotEqual(s, Functions.randomString(20))
+               End Sub)
     End Sub
 End Class
