@@ -333,7 +333,7 @@ Public Class Form1
             End If
 
             ' A pattern entry that is not a number, or an index past the end, throws here. The
-            ' Catch below logs it to the console and no bet is sent.
+            ' Catch below logs it to the console, no bet is sent and auto betting ends.
             Dim pattern_guess As Integer = TextBox1.Text.Split(",")(_idx)
             Dim guess As String = "higherEqual"
             Dim rank As Integer = 0
@@ -417,16 +417,27 @@ Public Class Form1
 
         Catch ex As Exception
             Console.WriteLine(ex.ToString)
+            _auto_bet = False
+            bot_stopped = True
+            Call changeTextControl(Me.Button5, "Pause On Pattern")
+            Call enabledControl(Button1, True)
+            Call enabledControl(Button2, True)
+            Call enabledControl(Button3, True)
+            Call enabledControl(Button4, True)
+            Call enabledControl(Button5, True)
         End Try
     End Sub
 
     Dim _bet_id_log As String
     Private Sub ctrlCopyBetID(sender As Object, e As MouseEventArgs) Handles ListView1.MouseUp
-        If e.Button = MouseButtons.Right Then
-            ' Expects a selected row. With none selected, Item(0) throws.
-            _bet_id_log = ListView1.SelectedItems.Item(0).Text
-            Me.betMenu.Show(MousePosition)
-        End If
+        Try
+            If e.Button = MouseButtons.Right Then
+                ' Expects a selected row. With none selected, Item(0) throws and no menu is shown.
+                _bet_id_log = ListView1.SelectedItems.Item(0).Text
+                Me.betMenu.Show(MousePosition)
+            End If
+        Catch ex As Exception
+        End Try
     End Sub
 
     Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click
@@ -646,6 +657,7 @@ Public Class Form1
             Else
                 is_connected = False
                 logged_in = False
+                Call enabledControl(Button8, True)
             End If
         Catch ex As Exception
         End Try
@@ -819,11 +831,18 @@ Public Class Form1
             Dim _can_co As Boolean = False
             For Each rv In _rounds
                 ' Cashout needs at least one round that was not a skip. Otherwise the method
-                ' returns before any request.
+                ' gives the buttons back and returns before any request.
                 If (rv.guess.ToLower <> "skip") Then _can_co = True
             Next
 
-            If _rounds.Count = 0 Or _can_co = False Then Exit Sub
+            If _rounds.Count = 0 Or _can_co = False Then
+                Call enabledControl(Button1, True)
+                Call enabledControl(Button2, True)
+                Call enabledControl(Button3, True)
+                Call enabledControl(Button4, True)
+                Call enabledControl(Button5, True)
+                Exit Sub
+            End If
 
             Dim bet_req As New StakeRequest With {.query = GqlS.hiloCashout}
             bet_req.hiloCashout()
@@ -855,6 +874,12 @@ Public Class Form1
                 Call enabledControl(Button5, True)
             End If
         Catch ex As Exception
+            ' A game that has no rounds yet (none was played) throws above.
+            Call enabledControl(Button1, True)
+            Call enabledControl(Button2, True)
+            Call enabledControl(Button3, True)
+            Call enabledControl(Button4, True)
+            Call enabledControl(Button5, True)
         End Try
     End Sub
 

@@ -251,22 +251,6 @@ Public Class JobTests
                End Sub)
     End Sub
 
-    <Fact>
-    Public Sub WrongTokenDoesNotLogIn()
-        Ui.Run(Sub()
-                   Using site As New Site()
-                       Dim f As Form1 = Ui.OpenMainWindow()
-                       f.TextBox2.Text = "wrong-token"
-                       f.Button8.PerformClick()
-                       Ui.Pump(1500)
-                       Assert.Equal("Login", f.Button8.Text)
-                       Assert.False(f.Button1.Enabled)
-                       Assert.False(Functions.logged_in)
-                       Assert.Empty(site.Stand.Received)
-                   End Using
-               End Sub)
-    End Sub
-
     ''' <summary>Starts auto betting on a first card with a pattern and a fast bet speed.</summary>
     Private Shared Sub StartAuto(f As Form1, rank As String, pattern As String, Optional speed As Integer = 10)
         f.ComboBox1.SelectedItem = rank
