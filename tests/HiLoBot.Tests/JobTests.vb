@@ -136,13 +136,9 @@ Public Class JobTests
         Ui.Run(Sub()
                    Using site As New Site()
                        Dim f As Form1 = site.OpenAndLogin()
-                       f.ComboBox1.SelectedItem = "7"
-                       f.NumericUpDown1.Value = 0.0001D
                        f.NumericUpDown2.Value = 2
                        f.NumericUpDown3.Value = 1
-                       f.NumericUpDown5.Value = 10
-                       f.TextBox1.Text = "1,0"
-                       f.Button5.PerformClick()
+                       Ui.StartAuto(f, "7", "1,0")
                        Assert.Equal("Stop On Pattern", f.Button5.Text)
                        ' Seed 7: high on 7 draws a 5 and loses; the next game wins high on 7 and low on 9.
                        Ui.WaitFor(Function() site.Guesses().Count = 3 AndAlso f.Button1.Enabled AndAlso f.Button5.Enabled, "auto pause")
@@ -251,22 +247,13 @@ Public Class JobTests
                End Sub)
     End Sub
 
-    ''' <summary>Starts auto betting on a first card with a pattern and a fast bet speed.</summary>
-    Private Shared Sub StartAuto(f As Form1, rank As String, pattern As String, Optional speed As Integer = 10)
-        f.ComboBox1.SelectedItem = rank
-        f.NumericUpDown1.Value = 0.0001D
-        f.NumericUpDown5.Value = speed
-        f.TextBox1.Text = pattern
-        f.Button5.PerformClick()
-    End Sub
-
     <Fact>
     Public Sub AutoPlaysCodesFourAndFiveAgainstSevenAndSkips()
         Ui.Run(Sub()
                    Using site As New Site(seed:=17)
                        Dim f As Form1 = site.OpenAndLogin()
                        ' Seed 17 draws 8, 9, 12: on K code 5 is low, on 8 code 4 is the opposite of low.
-                       StartAuto(f, "K", "5,4,7")
+                       Ui.StartAuto(f, "K", "5,4,7")
                        Ui.WaitFor(Function() site.Guesses().Count = 3 AndAlso f.Button5.Enabled AndAlso f.Button5.Text = "Pause On Pattern", "auto pause")
                        Assert.Equal({"lower", "higherEqual", "skip"}, site.Guesses().ToArray())
                    End Using
@@ -280,7 +267,7 @@ Public Class JobTests
                        Dim f As Form1 = site.OpenAndLogin()
                        f.NumericUpDown4.Value = 1.5D
                        ' Seed 7: high on 7 loses to a 5, then wins 1.84x on a 9.
-                       StartAuto(f, "7", "1,1,1,1,1")
+                       Ui.StartAuto(f, "7", "1,1,1,1,1")
                        Ui.WaitFor(Function() site.Guesses().Count = 2 AndAlso f.Button5.Enabled AndAlso f.Button5.Text = "Pause On Pattern", "pause on payout")
                        Ui.Pump(500)
                        Assert.Equal(2, site.Guesses().Count)
@@ -294,7 +281,7 @@ Public Class JobTests
         Ui.Run(Sub()
                    Using site As New Site()
                        Dim f As Form1 = site.OpenAndLogin()
-                       StartAuto(f, "7", String.Join(",", Enumerable.Repeat("7", 30)), 200)
+                       Ui.StartAuto(f, "7", String.Join(",", Enumerable.Repeat("7", 30)), 200)
                        Ui.WaitFor(Function() site.Guesses().Count >= 1, "first skip")
                        f.Button5.PerformClick()
                        Ui.WaitFor(Function() f.Button5.Enabled AndAlso f.Button5.Text = "Pause On Pattern" AndAlso f.Button1.Enabled, "stop")

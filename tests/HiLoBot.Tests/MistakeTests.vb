@@ -50,11 +50,7 @@ Public Class MistakeTests
         Ui.Run(Sub()
                    Using site As New Site()
                        Dim f As Form1 = site.OpenAndLogin()
-                       f.ComboBox1.SelectedItem = "7"
-                       f.NumericUpDown1.Value = 0.0001D
-                       f.NumericUpDown5.Value = 10
-                       f.TextBox1.Text = "7,x,0"
-                       f.Button5.PerformClick()
+                       Ui.StartAuto(f, "7", "7,x,0")
                        Ui.WaitFor(Function() ButtonsBack(f) AndAlso f.Button5.Text = "Pause On Pattern", "auto ended")
                        Ui.Pump(300)
                        Assert.Equal({"skip"}, site.Guesses().ToArray())

@@ -93,6 +93,14 @@ Friend Module Ui
         Application.DoEvents()
         Return f
     End Function
+    ''' <summary>Starts auto betting on a first card with a pattern and a fast bet speed.</summary>
+    Friend Sub StartAuto(f As Form1, rank As String, pattern As String, Optional speed As Integer = 10)
+        f.ComboBox1.SelectedItem = rank
+        f.NumericUpDown1.Value = 0.0001D
+        f.NumericUpDown5.Value = speed
+        f.TextBox1.Text = pattern
+        f.Button5.PerformClick()
+    End Sub
 End Module
 
 ''' <summary>
