@@ -27,8 +27,16 @@ Public Class BettingSite
     Private serverSeed As String = NewSeed()
     Private nonce As Integer
 
+    Private ReadOnly log As New List(Of KeyValuePair(Of String, JObject))
+
     ''' <summary>Every operation that passed the token check, in order, with its variables.</summary>
-    Public ReadOnly Property Received As New List(Of KeyValuePair(Of String, JObject))
+    Public ReadOnly Property Received As List(Of KeyValuePair(Of String, JObject))
+        Get
+            SyncLock gate
+                Return log.ToList()
+            End SyncLock
+        End Get
+    End Property
 
     Public Shared Sub Main(args As String())
         Dim balances As New Dictionary(Of String, Double)
@@ -112,7 +120,7 @@ Public Class BettingSite
             Dim op As String = CStr(body("operationName"))
             Dim vars As JObject = If(TryCast(body("variables"), JObject), New JObject)
             If String.IsNullOrWhiteSpace(CStr(body("query"))) Then Throw New Refusal("The query is empty", "badRequest", 400)
-            Received.Add(New KeyValuePair(Of String, JObject)(op, vars))
+            log.Add(New KeyValuePair(Of String, JObject)(op, vars))
 
             Select Case op
                 Case "initialUserRequest"

@@ -3,7 +3,7 @@ Imports System.Threading
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Runs a test body on its own UI thread, as the program's main thread, and pumps its messages
+''' Runs the test bodies on one UI thread, as the program's main thread, and pumps its messages
 ''' while the program's background threads post back to the window.
 ''' </summary>
 Friend Module Ui
