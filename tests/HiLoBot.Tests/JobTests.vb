@@ -57,11 +57,8 @@ Public Class JobTests
         Ui.Run(Sub()
                    Using site As New Site()
                        Dim f As Form1 = site.OpenAndLogin()
-                       f.ComboBox1.SelectedItem = "7"
                        f.ComboBox2.SelectedItem = "H"
-                       f.NumericUpDown1.Value = 0.001D
-                       f.Button3.PerformClick()
-                       Ui.WaitFor(Function() site.Guesses().Count = 1 AndAlso f.Button1.Enabled, "skip")
+                       Ui.PlayOn(f, site, "7", f.Button3)
                        Dim bet = site.Stand.LastBet()
                        Assert.Equal("7", CStr(bet("state")("startCard")("rank")))
                        Assert.Equal("H", CStr(bet("state")("startCard")("suit")))
@@ -86,22 +83,13 @@ Public Class JobTests
                End Sub)
     End Sub
 
-    ''' <summary>Starts a game on the first card with a button, as a user does, and waits for its answer.</summary>
-    Private Shared Sub PlayOn(f As Form1, site As Site, rank As String, button As Button)
-        f.ComboBox1.SelectedItem = rank
-        f.NumericUpDown1.Value = 0.001D
-        Dim before As Integer = site.Guesses().Count
-        button.PerformClick()
-        Ui.WaitFor(Function() site.Guesses().Count = before + 1 AndAlso f.Button1.Enabled, "guess")
-    End Sub
-
     <Fact>
     Public Sub CashoutEndsTheGameAndPaysIntoTheBalance()
         Ui.Run(Sub()
                    Using site As New Site()
                        Dim f As Form1 = site.OpenAndLogin()
                        ' Seed 7 draws a 5 first: "higher" on an ace wins.
-                       PlayOn(f, site, "A", f.Button1)
+                       Ui.PlayOn(f, site, "A", f.Button1)
                        Dim multiplier As Double = CDbl(site.Stand.LastBet()("payoutMultiplier"))
                        Assert.True(multiplier > 1)
                        f.Button4.PerformClick()
@@ -119,7 +107,7 @@ Public Class JobTests
                    Using site As New Site()
                        Dim f As Form1 = site.OpenAndLogin()
                        ' Low on an ace guesses "equal"; seed 7 draws a 5, so the game is lost.
-                       PlayOn(f, site, "A", f.Button2)
+                       Ui.PlayOn(f, site, "A", f.Button2)
                        Assert.Equal("equal", site.Guesses().Last)
                        Ui.WaitFor(Function() f.ListView1.Items.Count = 1, "log row")
                        Dim row As ListViewItem = f.ListView1.Items(0)
@@ -163,7 +151,7 @@ Public Class JobTests
                        Ui.WaitFor(Function() Status(f) = "Status: Seed change" AndAlso f.Button7.Enabled, "seed change")
                        Assert.Matches("^[a-z0-9]{15}$", CStr(site.Stand.Received.Last.Value("seed")))
 
-                       PlayOn(f, site, "7", f.Button3)
+                       Ui.PlayOn(f, site, "7", f.Button3)
                        f.Button7.PerformClick()
                        Ui.WaitFor(Function() Status(f) = "Status: Finish your active game before you rotate the seeds" AndAlso f.Button7.Enabled, "seed error")
                    End Using
@@ -189,7 +177,7 @@ Public Class JobTests
         Ui.Run(Sub()
                    Using site As New Site()
                        Dim f As Form1 = site.OpenAndLogin()
-                       PlayOn(f, site, "A", f.Button2)
+                       Ui.PlayOn(f, site, "A", f.Button2)
                        Ui.WaitFor(Function() f.ListView1.Items.Count = 1, "log row")
                        f.ListView1.Items(0).Selected = True
                        GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.ListView1, {New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
@@ -216,7 +204,7 @@ Public Class JobTests
         Ui.Run(Sub()
                    Using site As New Site()
                        Dim f As Form1 = site.OpenAndLogin()
-                       PlayOn(f, site, "A", f.Button2)
+                       Ui.PlayOn(f, site, "A", f.Button2)
                        Ui.WaitFor(Function() f.Label4.Text = ": -0.00100000 BTC", "session profit")
                        GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.LinkLabel2, {New LinkLabelLinkClickedEventArgs(f.LinkLabel2.Links(0))})
                        Assert.Equal(": 0.00000000 BTC", f.Label4.Text)

@@ -22,23 +22,17 @@ Public Class MistakeTests
                End Sub)
     End Sub
 
-    Private Shared Function ButtonsBack(f As Form1) As Boolean
-        Return {f.Button1, f.Button2, f.Button3, f.Button4, f.Button5}.All(Function(b) b.Enabled)
-    End Function
-
     <Fact>
     Public Sub CashoutWithNoGameOrOnlySkipsGivesTheButtonsBack()
         Ui.Run(Sub()
                    Using site As New Site()
                        Dim f As Form1 = site.OpenAndLogin()
                        f.Button4.PerformClick()
-                       Ui.WaitFor(Function() ButtonsBack(f), "buttons back with no game")
+                       Ui.WaitFor(Function() Ui.ButtonsBack(f), "buttons back with no game")
 
-                       f.NumericUpDown1.Value = 0.001D
-                       f.Button3.PerformClick()
-                       Ui.WaitFor(Function() site.Guesses().Count = 1 AndAlso ButtonsBack(f), "skip")
+                       Ui.PlayOn(f, site, "A", f.Button3)
                        f.Button4.PerformClick()
-                       Ui.WaitFor(Function() ButtonsBack(f), "buttons back with only skips")
+                       Ui.WaitFor(Function() Ui.ButtonsBack(f), "buttons back with only skips")
                        Assert.DoesNotContain(site.Stand.Received, Function(r) r.Key = "HiloCashout")
                        Assert.True(CBool(site.Stand.LastBet()("active")))
                    End Using
@@ -51,7 +45,7 @@ Public Class MistakeTests
                    Using site As New Site()
                        Dim f As Form1 = site.OpenAndLogin()
                        Ui.StartAuto(f, "7", "7,x,0")
-                       Ui.WaitFor(Function() ButtonsBack(f) AndAlso f.Button5.Text = "Pause On Pattern", "auto ended")
+                       Ui.WaitFor(Function() Ui.ButtonsBack(f) AndAlso f.Button5.Text = "Pause On Pattern", "auto ended")
                        Ui.Pump(300)
                        Assert.Equal({"skip"}, site.Guesses().ToArray())
                        Assert.False(CBool(GetType(Form1).GetField("_auto_bet", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))

@@ -93,6 +93,21 @@ Friend Module Ui
         Application.DoEvents()
         Return f
     End Function
+
+    ''' <summary>High, Low, Skip, Cashout and the auto button are all enabled.</summary>
+    Friend Function ButtonsBack(f As Form1) As Boolean
+        Return {f.Button1, f.Button2, f.Button3, f.Button4, f.Button5}.All(Function(b) b.Enabled)
+    End Function
+
+    ''' <summary>Starts a game on the first card with a button, as a user does, and waits for its answer.</summary>
+    Friend Sub PlayOn(f As Form1, site As Site, rank As String, button As Button)
+        f.ComboBox1.SelectedItem = rank
+        f.NumericUpDown1.Value = 0.001D
+        Dim before As Integer = site.Guesses().Count
+        button.PerformClick()
+        WaitFor(Function() site.Guesses().Count = before + 1 AndAlso ButtonsBack(f), "guess")
+    End Sub
+
     ''' <summary>Starts auto betting on a first card with a pattern and a fast bet speed.</summary>
     Friend Sub StartAuto(f As Form1, rank As String, pattern As String, Optional speed As Integer = 10)
         f.ComboBox1.SelectedItem = rank
