@@ -14,21 +14,19 @@ Public Class DonationForm
             Dim user_req As New StakeRequest
             user_req.UserQuery(author_name)
             resp = Await user_req.execute
-            If Not showError(resp) Then
-                Dim user_id As String = resp.User.id
+            If showError(resp) Then Exit Try
+            Dim user_id As String = resp.User.id
 
-                Dim chat_req As New StakeRequest
-                chat_req.PublicChatsQuery()
-                resp = Await chat_req.execute
-                If Not showError(resp) Then
-                    Dim tip_req As New StakeRequest
-                    tip_req.sendTip(NumericUpDown1.Value, resp.PublicChats.First.id, user_id, False, _currency)
-                    resp = Await tip_req.execute
-                    If Not showError(resp) Then
-                        Call changeTextControl(Label2, String.Format("Status: {0}", "Thank you! Tip sent"))
-                    End If
-                End If
-            End If
+            Dim chat_req As New StakeRequest
+            chat_req.PublicChatsQuery()
+            resp = Await chat_req.execute
+            If showError(resp) Then Exit Try
+
+            Dim tip_req As New StakeRequest
+            tip_req.sendTip(NumericUpDown1.Value, resp.PublicChats.First.id, user_id, False, _currency)
+            resp = Await tip_req.execute
+            If showError(resp) Then Exit Try
+            Call changeTextControl(Label2, String.Format("Status: {0}", "Thank you! Tip sent"))
         Catch ex As Exception
             Call changeTextControl(Label2, String.Format("Status: {0}", ex.Message))
         End Try
