@@ -866,7 +866,9 @@ Public Class Form1
                     HiLoResponse(resp.HiLoCashout)
                 End If
             Else
-                Me.StatusStrip1.Invoke(Sub() Me.ToolStripStatusLabel1.Text = String.Format("Status: {0}", resp.errors.First.message))
+                If resp.errors.Count > 0 Then
+                    Me.StatusStrip1.Invoke(Sub() Me.ToolStripStatusLabel1.Text = String.Format("Status: {0}", resp.errors.First.message))
+                End If
                 Call enabledControl(Button1, True)
                 Call enabledControl(Button2, True)
                 Call enabledControl(Button3, True)

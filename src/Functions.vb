@@ -282,7 +282,7 @@ Module Functions
                 li_ft.SubItems.Add(FormatNumber(obj.amount, 8) & " " & obj.currency.ToUpper())
 
                 lf.Items.Add(li_ft)
-                If lf.Items.Count > limit Then lf.Items.RemoveAt(lf.Items.Count - 1)
+                If lf.Items.Count > limit Then lf.Items.RemoveAt(0)
             End If
         Catch ex As Exception
         End Try
@@ -298,7 +298,7 @@ Module Functions
                 li_ft.SubItems.Add(FormatNumber(obj.vault.amount, 8))
 
                 lf.Items.Add(li_ft)
-                If lf.Items.Count > limit Then lf.Items.RemoveAt(lf.Items.Count - 1)
+                If lf.Items.Count > limit Then lf.Items.RemoveAt(0)
             End If
         Catch ex As Exception
         End Try
@@ -334,8 +334,8 @@ Module Functions
                     Try
                         Dim hilofield As String = String.Format("[{0}x] ", FormatNumber(obj.payoutMultiplier, 2)) & obj.state.startCard.rank & obj.state.startCard.suit & ", "
                         Dim idx As Integer = 0
-                        If current_game.state.rounds.Count > 0 Then
-                            For Each cd As HiLoRevealed In current_game.state.rounds
+                        If obj.state.rounds.Count > 0 Then
+                            For Each cd As HiLoRevealed In obj.state.rounds
                                 hilofield &= cd.card.rank & cd.card.suit & ", "
                                 idx += 1
                             Next

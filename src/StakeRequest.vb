@@ -595,9 +595,11 @@ Public Class StakeRequest
                 Try
                     If respType = "json" Then
                         Dim JsonDeserialize = New RestSharp.Deserializers.JsonDeserializer()
-                        ' Deserializing replaces res with a new instance, so anything set on the
-                        ' earlier instance is not carried over.
+                        ' Deserializing replaces res with a new instance, so the elapsed time set
+                        ' on the earlier instance is carried over by hand.
+                        Dim elapsedTime As Double = res.elapsedTime
                         res = JsonDeserialize.Deserialize(Of T)(resp)
+                        res.elapsedTime = elapsedTime
                         res.Success = True
                     End If
 
@@ -620,8 +622,9 @@ Public Class StakeRequest
                     res.RawContent = resp.Content
                 End Try
 
-                ' A 200 forces Success to true, even if deserialization failed in the block above.
-                If resp.StatusCode = HttpStatusCode.OK Then
+                ' A 200 forces Success to true, so a reply that carries GraphQL errors still
+                ' counts as answered, unless parsing failed and left its content in ErrorMessage.
+                If resp.StatusCode = HttpStatusCode.OK AndAlso res.ErrorMessage Is Nothing Then
                     res.Success = True
                 End If
             End If

@@ -92,10 +92,9 @@ Public Class StakeResponse
     End Property
 
     ''' <summary>
-    ''' Parses m_raw_content into the fields below. Only m_Success is reset on each call. The user,
-    ''' the bet, the lists and errors keep their old values unless the new reply carries them, so a
-    ''' reply without a bet leaves the previous bet readable, and stale errors stay after a later
-    ''' successful reply.
+    ''' Parses m_raw_content into the fields below. Only m_Success and errors are reset on each
+    ''' call. The user, the bet and the lists keep their old values unless the new reply carries
+    ''' them, so a reply without a bet leaves the previous bet readable.
     ''' </summary>
     Public Sub Initialize()
         If m_raw_content Is Nothing Then
@@ -109,14 +108,15 @@ Public Class StakeResponse
                 ' Starts as True. The first item that has "errors" sets it to False, replaces the
                 ' errors list and stops the loop, so later items in the batch are not read.
                 m_Success = True 'Reset
+                errors = New List(Of ErrorDetail)
                 For Each jItem As JObject In objArray
                     If Not jItem("errors") Is Nothing Then
                         m_Success = False
                         errors = JsonConvert.DeserializeObject(Of List(Of ErrorDetail))(jItem("errors").ToString())
                         Exit For
                     End If
-                    ' If an item has no "data", indexing Nothing throws here. The outer Catch only
-                    ' logs it, so Success stays True and the remaining items are skipped.
+                    ' If an item has no "data", indexing Nothing throws here. The outer Catch sets
+                    ' Success to False, and the remaining items are skipped.
                     If Not jItem("data")("info") Is Nothing Then
                         RespInfo = JsonConvert.DeserializeObject(Of ResponseInfo)(jItem("data")("info").ToString())
                     End If
@@ -286,9 +286,11 @@ Public Class StakeResponse
                     End If
                 Next
             Catch ex As Exception
-                ' Parse failures only reach the console. Success and the fields keep whatever was
-                ' set before the exception.
+                ' A parse failure is no success, and the content that failed is kept in
+                ' ErrorMessage. The fields keep whatever was set before the exception.
                 Console.WriteLine(ex.ToString())
+                m_Success = False
+                m_ErrorMessage = m_raw_content
             End Try
 
 
@@ -475,7 +477,7 @@ Public Class StakeResponse
         End Set
     End Property
     ''' <summary>
-    ''' Replaced, not appended, when a reply item carries errors.
+    ''' Emptied on each parse, and replaced, not appended, when a reply item carries errors.
     ''' </summary>
     Public Property errors As List(Of ErrorDetail)
     Public Property PublicChats As List(Of RoomInfo)

@@ -92,7 +92,8 @@ Public Class RuleTests
         Ui.Run(Sub()
                    Dim log As New ListView
                    Dim won As Bet = HiloBet(1.5, 0.0015, "7", "H", "9", "S")
-                   Functions.current_game = won
+                   ' The row shows the logged bet's own cards, whatever game is current.
+                   Functions.current_game = HiloBet(1, 0, "2", "C", "3", "C", "4", "C")
                    Functions.addToLog(log, won, 1)
                    Dim row As ListViewItem = log.Items(0)
                    Assert.Equal({"bet-1", "[1.50x] 7♥, 9♤", "0.00100000", "0.00050000", "hilo"}, row.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text).ToArray())
