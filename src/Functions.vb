@@ -94,9 +94,9 @@ Module Functions
     ''' Each delegate matches the helper that re-posts itself with BeginInvoke. The argument array
     ''' must follow the same parameter order.
     ''' </summary>
-    Public Delegate Sub akTextControl(ctr As Control, bool As String)
+    Public Delegate Sub akTextControl(ctr As Control, text As String)
     Public Delegate Sub akEnableDisabledControl(ctr As Control, bool As Boolean)
-    Public Delegate Sub akValueControl(ctr As NumericUpDown, bool As Double)
+    Public Delegate Sub akValueControl(ctr As NumericUpDown, value As Double)
     Public Delegate Sub akCheckedControl(ctr As CheckBox, bool As Boolean)
     Public Delegate Sub akCheckedRBControl(ctr As RadioButton, bool As Boolean)
     Public Delegate Sub akRainAddToLogControl(lf As ListView, obj As RainReceived, idx As Integer, limit As Integer)
@@ -104,8 +104,8 @@ Module Functions
     Public Delegate Sub akVaultAddToLogControl(lf As ListView, obj As InfoBalance, limit As Integer)
     Public Delegate Sub akAddToLogControl(lf As ListView, obj As Bet, limit As Integer)
     Public Delegate Sub akclearListViewItemControl(lf As ListView)
-    Public Delegate Sub akBalanceControl(ctr As ComboBox, bool As List(Of InfoBalance), idx As Integer, show_amount As Boolean)
-    Public Delegate Sub akCardDisplay(ctr As LinkLabel, bool As Bet)
+    Public Delegate Sub akBalanceControl(ctr As ComboBox, balances As List(Of InfoBalance), idx As Integer, show_amount As Boolean)
+    Public Delegate Sub akCardDisplay(ctr As LinkLabel, bet As Bet)
 
     ''' <summary>
     ''' Milliseconds since the Unix epoch as a decimal string. The Double-to-Long assignment rounds
@@ -152,13 +152,13 @@ Module Functions
     ''' shows as 0.12345678. An idx outside the new list throws and is swallowed, leaving the items
     ''' filled but nothing selected.
     ''' </summary>
-    Public Sub BalanceControl(ctr As ComboBox, bool As List(Of InfoBalance), Optional idx As Integer = 0, Optional show_amount As Boolean = True)
+    Public Sub BalanceControl(ctr As ComboBox, balances As List(Of InfoBalance), Optional idx As Integer = 0, Optional show_amount As Boolean = True)
         Try
             If (ctr.InvokeRequired) Then
-                ctr.BeginInvoke(New akBalanceControl(AddressOf BalanceControl), {ctr, bool, idx, show_amount})
+                ctr.BeginInvoke(New akBalanceControl(AddressOf BalanceControl), {ctr, balances, idx, show_amount})
             Else
                 ctr.Items.Clear()
-                For Each obj As InfoBalance In bool
+                For Each obj As InfoBalance In balances
                     If show_amount = True Then
                         Dim amount = Truncate(obj.available.amount * 100000000)
                         ctr.Items.Add(String.Format("{0} {1}", obj.available.currency.ToUpper(), FormatNumber(amount * 0.00000001, 8)))
@@ -176,29 +176,29 @@ Module Functions
     ''' Shows each card as rank + suit + space. Red cards become link areas so they draw in
     ''' LinkColor. Their length is 3 for "10" and 2 otherwise.
     ''' </summary>
-    Public Sub cardDisplay(ctr As LinkLabel, bool As Bet)
+    Public Sub cardDisplay(ctr As LinkLabel, bet As Bet)
         If (ctr.InvokeRequired) Then
-            ctr.BeginInvoke(New akCardDisplay(AddressOf cardDisplay), {ctr, bool})
+            ctr.BeginInvoke(New akCardDisplay(AddressOf cardDisplay), {ctr, bet})
         Else
             Try
-                Dim tt As String = bool.state.startCard.rank & bool.state.startCard.suit & " "
+                Dim tt As String = bet.state.startCard.rank & bet.state.startCard.suit & " "
                 Dim startPos As New List(Of Integer)
                 Dim endPos As New List(Of Integer)
 
-                If bool.state.startCard.warna = "red" Then
-                    If bool.state.startCard.rank = "10" Then
+                If bet.state.startCard.warna = "red" Then
+                    If bet.state.startCard.rank = "10" Then
                         endPos.Add(3)
                     Else
                         endPos.Add(2)
                     End If
                     ' Offset of the card just added: for "10H " it is 4 − (3 + 1) = 0.
-                    startPos.Add(tt.Length - ((bool.state.startCard.rank & bool.state.startCard.suit).Length + 1))
+                    startPos.Add(tt.Length - ((bet.state.startCard.rank & bet.state.startCard.suit).Length + 1))
                 End If
 
-                If bool.state.rounds IsNot Nothing Then
-                    If bool.state.rounds.Count > 0 Then
-                        For rx As Integer = 0 To bool.state.rounds.Count - 1
-                            Dim CardObjArr As HiLoRevealed = bool.state.rounds(rx)
+                If bet.state.rounds IsNot Nothing Then
+                    If bet.state.rounds.Count > 0 Then
+                        For rx As Integer = 0 To bet.state.rounds.Count - 1
+                            Dim CardObjArr As HiLoRevealed = bet.state.rounds(rx)
                             Dim nCard As Cards = CardObjArr.card
                             tt &= nCard.rank & nCard.suit & " "
                             If nCard.warna = "red" Then
@@ -236,19 +236,19 @@ Module Functions
         End If
     End Sub
 
-    Public Sub changeTextControl(ctr As Control, bool As String)
+    Public Sub changeTextControl(ctr As Control, text As String)
         If (ctr.InvokeRequired) Then
-            ctr.BeginInvoke(New akTextControl(AddressOf changeTextControl), {ctr, bool})
+            ctr.BeginInvoke(New akTextControl(AddressOf changeTextControl), {ctr, text})
         Else
-            ctr.Text = bool
+            ctr.Text = text
         End If
     End Sub
 
-    Public Sub changeValueControl(ctr As NumericUpDown, bool As Double)
+    Public Sub changeValueControl(ctr As NumericUpDown, value As Double)
         If (ctr.InvokeRequired) Then
-            ctr.BeginInvoke(New akValueControl(AddressOf changeValueControl), {ctr, bool})
+            ctr.BeginInvoke(New akValueControl(AddressOf changeValueControl), {ctr, value})
         Else
-            ctr.Value = bool
+            ctr.Value = value
         End If
     End Sub
 
@@ -916,11 +916,11 @@ Module Functions
     End Function
 
     ''' <summary>
-    ''' Runs seconds / 10 + 1 passes of 10 ms, so the wait is roughly that many milliseconds.
+    ''' Runs milliseconds / 10 + 1 passes of 10 ms, so the wait is roughly that long.
     ''' Example: 1000 gives 101 passes, about 1010 ms. It ends early once bot_stopped is set.
     ''' </summary>
-    Public Sub sabarBos(ByVal seconds As Integer)
-        For i As Integer = 0 To seconds / 10
+    Public Sub sabarBos(ByVal milliseconds As Integer)
+        For i As Integer = 0 To milliseconds / 10
             Threading.Thread.Sleep(10)
             Application.DoEvents()
             If bot_stopped Then Exit For

@@ -240,22 +240,22 @@ Public Class StakeResponse
                         ' Set when name, racePosition or balances were read. In that case the
                         ' whole-user deserialization at the end of the chain is skipped, so those
                         ' partial values are not overwritten.
-                        Dim ProcessHarder As Boolean = False
+                        Dim userFieldsRead As Boolean = False
                         If Not jItem("data")("user")("name") Is Nothing Then
                             ' id is read only together with name. A reply that has name but no id
                             ' throws here.
                             _user.id = jItem("data")("user")("id").ToString()
                             _user.name = jItem("data")("user")("name").ToString()
-                            ProcessHarder = True
+                            userFieldsRead = True
                         End If
 
                         If Not jItem("data")("user")("racePosition") Is Nothing Then
                             _user.racePosition = JsonConvert.DeserializeObject(Of List(Of RaceUser))(jItem("data")("user")("racePosition").ToString())
-                            ProcessHarder = True
+                            userFieldsRead = True
                         End If
                         If Not jItem("data")("user")("balances") Is Nothing Then
                             _user.balances = JsonConvert.DeserializeObject(Of List(Of InfoBalance))(jItem("data")("user")("balances").ToString())
-                            ProcessHarder = True
+                            userFieldsRead = True
                         End If
                         ' tipList, activeBet, betList and activeServerSeed are exclusive. Only the
                         ' first one present is read, even if the reply contains several.
@@ -278,7 +278,7 @@ Public Class StakeResponse
                             If Not jItem("data")("user")("previousServerSeed") Is Nothing Then
                                 _user.previousServerSeed = JsonConvert.DeserializeObject(Of Seeds)(jItem("data")("user")("previousServerSeed").ToString())
                             End If
-                        ElseIf Not ProcessHarder Then
+                        ElseIf Not userFieldsRead Then
                             ' Replaces the whole User object. Any field set earlier, such as seeds
                             ' from another item, is lost if this JSON lacks it.
                             _user = JsonConvert.DeserializeObject(Of User)(jItem("data")("user").ToString())
