@@ -482,8 +482,6 @@ Public Class Form1
     Private Sub chat_socket_MessageReceived(sender As Object, e As MessageReceivedEventArgs)
         Try
             Dim p As messageData = JsonConvert.DeserializeObject(Of messageData)(e.Message)
-            Dim p_payload As New messagePayload
-            Dim p_data As New messageData
 
             Select Case p.type
                 Case "data"

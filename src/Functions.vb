@@ -523,8 +523,7 @@ Module Functions
         ''hash input text and save it to second byte array 
         hashData = hash.ComputeHash(dataToHash)
 
-        Dim hashHEX As Object = PrintByteArray(hashData)
-        Return hashHEX
+        Return PrintByteArray(hashData)
     End Function
 
     ''' <summary>
@@ -1520,10 +1519,6 @@ ErrorHandler:
     ''' caller.
     ''' </summary>
     Public Function readFileContent(fname As String) As String
-        Dim content As String = ""
-        Dim file_name As String = fname
-        content = System.IO.File.ReadAllText(file_name)
-
-        Return content
+        Return System.IO.File.ReadAllText(fname)
     End Function
 End Module

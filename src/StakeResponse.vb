@@ -83,7 +83,7 @@ Public Class StakeResponse
             Dim pattern As String = "[\t\r\n]+"
             Dim Replacement As String = ""
             Dim rgx As New Text.RegularExpressions.Regex(pattern)
-            m_raw_content = rgx.Replace(Value, Replacement).ToString
+            m_raw_content = rgx.Replace(Value, Replacement)
             m_raw_content = Replace(m_raw_content, vbCrLf, "")
             ' Every assignment re-parses, so setting RawContent is the only step needed to refresh
             ' this object.
